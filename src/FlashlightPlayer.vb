@@ -12,9 +12,12 @@ Public Class FlashlightPlayer
 
     ''' <summary>
     ''' The only state kept between key presses and ticks. True means the tick handler refits the
-    ''' light whenever Aim or Enter is held.
+    ''' light whenever Aim or Enter is pressed.
     ''' </summary>
     Private flash As Boolean = False
+    ' Whether Aim and Enter (without Cover) were held at the last tick, so a refit comes once a press.
+    Private aimHeld As Boolean = False
+    Private enterHeld As Boolean = False
 
 #Region "Properly Class"
     ''' <summary>
@@ -26,8 +29,8 @@ Public Class FlashlightPlayer
         BindKey(Settings.GetValueKey("Flashlight Once", "SETTINGS", Keys.O), AddressOf Flashlight)
     End Sub
     ''' <summary>
-    ''' Toggle handler. Turning on fits a light for the current weapon at once. Turning off deletes
-    ''' every light_1 object.
+    ''' Toggle handler. Turning on deletes every light_1 object and fits a light for the current weapon
+    ''' at once. Turning off deletes every light_1 object.
     ''' </summary>
     Private Sub Flashlight4Player()
         ' The flag flips before the weapon is checked. With a weapon that has no branch below, no
@@ -36,6 +39,11 @@ Public Class FlashlightPlayer
         flash = Not flash
 
         If flash Then
+            For Each obj0 As GTA.Object In World.GetAllObjects("light_1")
+                If Exists(obj0) AndAlso obj0 IsNot Nothing Then
+                    obj0.Delete()
+                End If
+            Next obj0
             Dim Dude As GTA.Ped
             Dim CurrentWeapon As GTA.Weapon
             Dim light As GTA.Object
@@ -291,21 +299,20 @@ Public Class FlashlightPlayer
         If flash Then
             Dude = Player.Character
             'Player Controls
-            If Game.isGameKeyPressed(GameKey.Aim) AndAlso Not Game.isGameKeyPressed(GameKey.Cover) Then
-                ' Aim without Cover. Each tick the key is held, all lights are deleted and one new
-                ' light is fitted. Deleting first keeps more than one light from piling up on the
+            If Game.isGameKeyPressed(GameKey.Aim) AndAlso Not Game.isGameKeyPressed(GameKey.Cover) AndAlso Not aimHeld Then
+                ' Aim without Cover. On the tick the key is pressed, all lights are deleted and one
+                ' new light is fitted. Deleting first keeps more than one light from piling up on the
                 ' hand.
                 For Each obj As GTA.Object In World.GetAllObjects("light_1")
                     If Exists(obj) AndAlso obj IsNot Nothing Then
                         obj.Delete()
                     End If
                 Next obj
-                ' Flashlight2 waits 1000 ms, so while Aim is held, refits happen about once a
-                ' second instead of every tick.
+                ' Flashlight2 waits 1000 ms before it shows the light.
                 Flashlight2()
             End If
             ' Enter gets the same delete-and-refit as Aim, again only when Cover is not held.
-            If Game.isGameKeyPressed(GameKey.Enter) AndAlso Not Game.isGameKeyPressed(GameKey.Cover) Then
+            If Game.isGameKeyPressed(GameKey.Enter) AndAlso Not Game.isGameKeyPressed(GameKey.Cover) AndAlso Not enterHeld Then
                 For Each obj2 As GTA.Object In World.GetAllObjects("light_1")
                     If Exists(obj2) AndAlso obj2 IsNot Nothing Then
                         obj2.Delete()
@@ -334,6 +341,8 @@ Public Class FlashlightPlayer
                 Next obj3
             End If
         End If
+        aimHeld = Game.isGameKeyPressed(GameKey.Aim) AndAlso Not Game.isGameKeyPressed(GameKey.Cover)
+        enterHeld = Game.isGameKeyPressed(GameKey.Enter) AndAlso Not Game.isGameKeyPressed(GameKey.Cover)
 
         'The Ped who has the laser is dead
         If Player.Character.isDead Then

@@ -14,6 +14,9 @@ Public Class LasersightPlayer
     ''' ammo and the once key leave it unchanged.
     ''' </summary>
     Dim flash As Boolean = False
+    ' Whether game key 9 and 8 (without 87) were held at the last tick, so a rebuild comes once a press.
+    Dim aimHeld As Boolean = False
+    Dim enterHeld As Boolean = False
 
     Public Sub New()
         BindKey(Settings.GetValueKey("LaserSight", "SETTINGS", Keys.Y), AddressOf Flashlight4Player)
@@ -21,12 +24,18 @@ Public Class LasersightPlayer
     End Sub
 
     ''' <summary>
-    ''' Toggle handler. Turning on builds a light only for the eleven weapons listed; any other
-    ''' weapon gets none, but flash still becomes True. Turning off deletes every light_2 object.
+    ''' Toggle handler. Turning on deletes every light_2 object and builds a light only for the eleven
+    ''' weapons listed; any other weapon gets none, but flash still becomes True. Turning off deletes
+    ''' every light_2 object.
     ''' </summary>
     Private Sub Flashlight4Player()
         flash = Not flash
         If flash Then
+            For Each Light As GTA.Object In World.GetAllObjects("light_2")
+                If Exists(Light) AndAlso Light IsNot Nothing Then
+                    Light.Delete()
+                End If
+            Next
             ' The weapon and ped are read once at the key press, so a switch during the wait below
             ' does not change which offsets are used.
             Dim Just As Weapon = Player.Character.Weapons.Current
@@ -248,8 +257,9 @@ Public Class LasersightPlayer
         If flash Then
             Dim PlayerPed As Ped = Player.Character
             ' With the light on, pressing game key 9 or 8 while game key 87 is not held deletes
-            ' every light. It then rebuilds one for whatever weapon is current at that moment.
-            If Game.isGameKeyPressed(CType(9, GameKey)) AndAlso Not Game.isGameKeyPressed(CType(87, GameKey)) Then
+            ' every light once a press. It then rebuilds one for whatever weapon is current at that
+            ' moment.
+            If Game.isGameKeyPressed(CType(9, GameKey)) AndAlso Not Game.isGameKeyPressed(CType(87, GameKey)) AndAlso Not aimHeld Then
                 Dim Lights() As GTA.Object = World.GetAllObjects("light_2")
                 For Each Light As GTA.Object In Lights
                     If Exists(Light) AndAlso Light IsNot Nothing Then
@@ -258,7 +268,7 @@ Public Class LasersightPlayer
                 Next
                 Flashlight2()
             End If
-            If Game.isGameKeyPressed(CType(8, GameKey)) AndAlso Not Game.isGameKeyPressed(CType(87, GameKey)) Then
+            If Game.isGameKeyPressed(CType(8, GameKey)) AndAlso Not Game.isGameKeyPressed(CType(87, GameKey)) AndAlso Not enterHeld Then
                 Dim Lights() As GTA.Object = World.GetAllObjects("light_2")
                 For Each Light As GTA.Object In Lights
                     If Exists(Light) AndAlso Light IsNot Nothing Then
@@ -289,6 +299,8 @@ Public Class LasersightPlayer
                 Next
             End If
         End If
+        aimHeld = Game.isGameKeyPressed(CType(9, GameKey)) AndAlso Not Game.isGameKeyPressed(CType(87, GameKey))
+        enterHeld = Game.isGameKeyPressed(CType(8, GameKey)) AndAlso Not Game.isGameKeyPressed(CType(87, GameKey))
         ' Death deletes the light but leaves flash as it was. If flash was True, the next press of
         ' the toggle key turns it off rather than on.
         If Player.Character.isDead Then

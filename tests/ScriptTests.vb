@@ -68,9 +68,25 @@ Public Class ScriptTests
         Game.RunTick()
         Dim light As [Object] = World.Objects.Single()
         Assert.Equal(New Vector3(0.1, 0, -0.005), light.Offset)
+        Game.RunTick()
+        Assert.Same(light, World.Objects.Single())
 
         Arm(Weapon.Rifle_M4)
         Game.HeldKeys.Add(GameKey.Cover)
+        Game.RunTick()
+        Assert.Same(light, World.Objects.Single())
+    End Sub
+
+    <Theory>
+    <InlineData(Keys.U)>
+    <InlineData(Keys.Y)>
+    Public Sub HoldingAimKeepsTheLightInsteadOfRefittingItEveryTick(toggle As Keys)
+        Game.PressKey(toggle)
+        Dim light As [Object] = World.Objects.Single()
+        Game.HeldKeys.Add(GameKey.Aim)
+        Game.RunTick()
+        Assert.NotSame(light, World.Objects.Single())
+        light = World.Objects.Single()
         Game.RunTick()
         Assert.Same(light, World.Objects.Single())
     End Sub
