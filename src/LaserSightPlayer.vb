@@ -14,7 +14,7 @@ Public Class LasersightPlayer
     ''' ammo and the once key leave it unchanged.
     ''' </summary>
     Dim flash As Boolean = False
-    ' Whether game key 9 and 8 (without 87) were held at the last tick, so a rebuild comes once a press.
+    ' Whether Aim and Enter (without Cover) were held at the last tick, so a rebuild comes once a press.
     Dim aimHeld As Boolean = False
     Dim enterHeld As Boolean = False
 
@@ -256,10 +256,10 @@ Public Class LasersightPlayer
     Private Sub FlashlightOnProperly_Tick(sender As Object, e As EventArgs) Handles Me.Tick
         If flash Then
             Dim PlayerPed As Ped = Player.Character
-            ' With the light on, pressing game key 9 or 8 while game key 87 is not held deletes
+            ' With the light on, pressing Aim or Enter while Cover is not held deletes
             ' every light once a press. It then rebuilds one for whatever weapon is current at that
             ' moment.
-            If Game.isGameKeyPressed(CType(9, GameKey)) AndAlso Not Game.isGameKeyPressed(CType(87, GameKey)) AndAlso Not aimHeld Then
+            If Game.isGameKeyPressed(GameKey.Aim) AndAlso Not Game.isGameKeyPressed(GameKey.Cover) AndAlso Not aimHeld Then
                 Dim Lights() As GTA.Object = World.GetAllObjects("light_2")
                 For Each Light As GTA.Object In Lights
                     If Exists(Light) AndAlso Light IsNot Nothing Then
@@ -268,7 +268,7 @@ Public Class LasersightPlayer
                 Next
                 Flashlight2()
             End If
-            If Game.isGameKeyPressed(CType(8, GameKey)) AndAlso Not Game.isGameKeyPressed(CType(87, GameKey)) AndAlso Not enterHeld Then
+            If Game.isGameKeyPressed(GameKey.Enter) AndAlso Not Game.isGameKeyPressed(GameKey.Cover) AndAlso Not enterHeld Then
                 Dim Lights() As GTA.Object = World.GetAllObjects("light_2")
                 For Each Light As GTA.Object In Lights
                     If Exists(Light) AndAlso Light IsNot Nothing Then
@@ -282,7 +282,7 @@ Public Class LasersightPlayer
         ' Nothing is rebuilt.
         If Not flash Then
             Dim PlayerPed As Ped = Player.Character
-            If Game.isGameKeyPressed(CType(9, GameKey)) AndAlso Not Game.isGameKeyPressed(CType(87, GameKey)) Then
+            If Game.isGameKeyPressed(GameKey.Aim) AndAlso Not Game.isGameKeyPressed(GameKey.Cover) Then
                 Dim Lights() As GTA.Object = World.GetAllObjects("light_2")
                 For Each Light As GTA.Object In Lights
                     If Exists(Light) AndAlso Light IsNot Nothing Then
@@ -290,7 +290,7 @@ Public Class LasersightPlayer
                     End If
                 Next
             End If
-            If Game.isGameKeyPressed(CType(8, GameKey)) AndAlso Not Game.isGameKeyPressed(CType(87, GameKey)) Then
+            If Game.isGameKeyPressed(GameKey.Enter) AndAlso Not Game.isGameKeyPressed(GameKey.Cover) Then
                 Dim Lights() As GTA.Object = World.GetAllObjects("light_2")
                 For Each Light As GTA.Object In Lights
                     If Exists(Light) AndAlso Light IsNot Nothing Then
@@ -299,8 +299,8 @@ Public Class LasersightPlayer
                 Next
             End If
         End If
-        aimHeld = Game.isGameKeyPressed(CType(9, GameKey)) AndAlso Not Game.isGameKeyPressed(CType(87, GameKey))
-        enterHeld = Game.isGameKeyPressed(CType(8, GameKey)) AndAlso Not Game.isGameKeyPressed(CType(87, GameKey))
+        aimHeld = Game.isGameKeyPressed(GameKey.Aim) AndAlso Not Game.isGameKeyPressed(GameKey.Cover)
+        enterHeld = Game.isGameKeyPressed(GameKey.Enter) AndAlso Not Game.isGameKeyPressed(GameKey.Cover)
         ' Death deletes the light but leaves flash as it was. If flash was True, the next press of
         ' the toggle key turns it off rather than on.
         If Player.Character.isDead Then
@@ -361,8 +361,8 @@ Public Class LasersightPlayer
 
     ''' <summary>
     ''' Once key. It clears all lights and builds one for the current weapon without touching flash.
-    ''' With flash False, that light stays until a tick clears it on death, on empty ammo, or on key
-    ''' 9 or 8.
+    ''' With flash False, that light stays until a tick clears it on death, on empty ammo, or on Aim
+    ''' or Enter.
     ''' </summary>
     Private Sub Flashlight()
         ' Clearing first keeps repeated presses from stacking several lights on the hand.
