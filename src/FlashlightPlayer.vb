@@ -276,9 +276,7 @@ Public Class FlashlightPlayer
         Else
             ' Turning off removes all light_1 objects, including a light fitted with the one-time
             ' key.
-            Dim AllObjects As GTA.Object()
-            AllObjects = World.GetAllObjects("light_1")
-            For Each LaserHazard As GTA.Object In AllObjects
+            For Each LaserHazard As GTA.Object In World.GetAllObjects("light_1")
                 If Exists(LaserHazard) Then
                     LaserHazard.Delete()
                 End If
@@ -294,10 +292,7 @@ Public Class FlashlightPlayer
     ''' tick is still subject to the later checks.
     ''' </summary>
     Private Sub FlashlightOnProperly_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Tick
-        Dim Dude As GTA.Ped
-
         If flash Then
-            Dude = Player.Character
             'Player Controls
             If Game.isGameKeyPressed(GameKey.Aim) AndAlso Not Game.isGameKeyPressed(GameKey.Cover) AndAlso Not aimHeld Then
                 ' Aim without Cover. On the tick the key is pressed, all lights are deleted and one
@@ -324,7 +319,6 @@ Public Class FlashlightPlayer
         ' With the toggle off, Aim or Enter only deletes. This is what removes a light fitted with
         ' the one-time key.
         If flash = False Then
-            Dude = Player.Character
             'Player Controls
             If Game.isGameKeyPressed(GameKey.Aim) AndAlso Not Game.isGameKeyPressed(GameKey.Cover) Then
                 For Each obj As GTA.Object In World.GetAllObjects("light_1")

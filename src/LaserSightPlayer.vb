@@ -239,8 +239,7 @@ Public Class LasersightPlayer
             End If
         Else
             ' Deletes every light_2 object in the world, including any made by the once key.
-            Dim Lights() As GTA.Object = World.GetAllObjects("light_2")
-            For Each Light As GTA.Object In Lights
+            For Each Light As GTA.Object In World.GetAllObjects("light_2")
                 If Exists(Light) Then
                     Light.Delete()
                 End If
@@ -255,13 +254,11 @@ Public Class LasersightPlayer
     ''' </summary>
     Private Sub FlashlightOnProperly_Tick(sender As Object, e As EventArgs) Handles Me.Tick
         If flash Then
-            Dim PlayerPed As Ped = Player.Character
             ' With the light on, pressing Aim or Enter while Cover is not held deletes
             ' every light once a press. It then rebuilds one for whatever weapon is current at that
             ' moment.
             If Game.isGameKeyPressed(GameKey.Aim) AndAlso Not Game.isGameKeyPressed(GameKey.Cover) AndAlso Not aimHeld Then
-                Dim Lights() As GTA.Object = World.GetAllObjects("light_2")
-                For Each Light As GTA.Object In Lights
+                For Each Light As GTA.Object In World.GetAllObjects("light_2")
                     If Exists(Light) AndAlso Light IsNot Nothing Then
                         Light.Delete()
                     End If
@@ -269,8 +266,7 @@ Public Class LasersightPlayer
                 Flashlight2()
             End If
             If Game.isGameKeyPressed(GameKey.Enter) AndAlso Not Game.isGameKeyPressed(GameKey.Cover) AndAlso Not enterHeld Then
-                Dim Lights() As GTA.Object = World.GetAllObjects("light_2")
-                For Each Light As GTA.Object In Lights
+                For Each Light As GTA.Object In World.GetAllObjects("light_2")
                     If Exists(Light) AndAlso Light IsNot Nothing Then
                         Light.Delete()
                     End If
@@ -281,18 +277,15 @@ Public Class LasersightPlayer
         ' With the light off, the same keys only clear lights, such as one left by the once key.
         ' Nothing is rebuilt.
         If Not flash Then
-            Dim PlayerPed As Ped = Player.Character
             If Game.isGameKeyPressed(GameKey.Aim) AndAlso Not Game.isGameKeyPressed(GameKey.Cover) Then
-                Dim Lights() As GTA.Object = World.GetAllObjects("light_2")
-                For Each Light As GTA.Object In Lights
+                For Each Light As GTA.Object In World.GetAllObjects("light_2")
                     If Exists(Light) AndAlso Light IsNot Nothing Then
                         Light.Delete()
                     End If
                 Next
             End If
             If Game.isGameKeyPressed(GameKey.Enter) AndAlso Not Game.isGameKeyPressed(GameKey.Cover) Then
-                Dim Lights() As GTA.Object = World.GetAllObjects("light_2")
-                For Each Light As GTA.Object In Lights
+                For Each Light As GTA.Object In World.GetAllObjects("light_2")
                     If Exists(Light) AndAlso Light IsNot Nothing Then
                         Light.Delete()
                     End If
@@ -304,8 +297,7 @@ Public Class LasersightPlayer
         ' Death deletes the light but leaves flash as it was. If flash was True, the next press of
         ' the toggle key turns it off rather than on.
         If Player.Character.isDead Then
-            Dim Lights() As GTA.Object = World.GetAllObjects("light_2")
-            For Each Light As GTA.Object In Lights
+            For Each Light As GTA.Object In World.GetAllObjects("light_2")
                 If Exists(Light) AndAlso Light IsNot Nothing Then
                     Light.Delete()
                 End If
@@ -314,16 +306,14 @@ Public Class LasersightPlayer
         ' Visibility is set afresh on every tick for every light_2 object. Nothing records that a
         ' light was hidden, so a hide holds only while its condition is still met on each tick.
         If Player.Character.isInVehicle() Then
-            Dim Lights() As GTA.Object = World.GetAllObjects("light_2")
-            For Each Light As GTA.Object In Lights
+            For Each Light As GTA.Object In World.GetAllObjects("light_2")
                 If Exists(Light) AndAlso Light IsNot Nothing Then
                     Light.Visible = False
                 End If
             Next
         End If
         If Not Player.Character.isInVehicle() Then
-            Dim Lights() As GTA.Object = World.GetAllObjects("light_2")
-            For Each Light As GTA.Object In Lights
+            For Each Light As GTA.Object In World.GetAllObjects("light_2")
                 If Exists(Light) AndAlso Light IsNot Nothing Then
                     Light.Visible = True
                 End If
@@ -333,8 +323,7 @@ Public Class LasersightPlayer
         ' Flash is not changed, so the light returns only when a later key press builds it again
         ' with ammo above zero.
         If Player.Character.Weapons.Current.Ammo <= 0 Then
-            Dim Lights() As GTA.Object = World.GetAllObjects("light_2")
-            For Each Light As GTA.Object In Lights
+            For Each Light As GTA.Object In World.GetAllObjects("light_2")
                 If Exists(Light) AndAlso Light IsNot Nothing Then
                     Light.Delete()
                 End If
@@ -344,8 +333,7 @@ Public Class LasersightPlayer
         ' holds for this tick, over the vehicle show and hide set above. Each animation check is a
         ' native call made per light on every tick.
         If Player.Character.isAlive Then
-            Dim Lights() As GTA.Object = World.GetAllObjects("light_2")
-            For Each Light As GTA.Object In Lights
+            For Each Light As GTA.Object In World.GetAllObjects("light_2")
                 If Exists(Light) AndAlso Light IsNot Nothing Then
                     ' This is a single-line If chain, so both "Light.Visible = True" and "Continue
                     ' For" belong only to the innermost If. The light is shown, and the hide below
@@ -366,8 +354,7 @@ Public Class LasersightPlayer
     ''' </summary>
     Private Sub Flashlight()
         ' Clearing first keeps repeated presses from stacking several lights on the hand.
-        Dim Lights() As GTA.Object = World.GetAllObjects("light_2")
-        For Each Light As GTA.Object In Lights
+        For Each Light As GTA.Object In World.GetAllObjects("light_2")
             If Exists(Light) AndAlso Light IsNot Nothing Then
                 Light.Delete()
             End If
