@@ -39,11 +39,11 @@ Public Class FlashlightPlayer
         flash = Not flash
 
         If flash Then
-            For Each obj0 As GTA.Object In World.GetAllObjects("light_1")
-                If Exists(obj0) AndAlso obj0 IsNot Nothing Then
-                    obj0.Delete()
+            For Each obj As GTA.Object In World.GetAllObjects("light_1")
+                If Exists(obj) AndAlso obj IsNot Nothing Then
+                    obj.Delete()
                 End If
-            Next obj0
+            Next obj
             Dim Dude As GTA.Ped
             Dim CurrentWeapon As GTA.Weapon
             Dim light As GTA.Object
@@ -276,9 +276,9 @@ Public Class FlashlightPlayer
         Else
             ' Turning off removes all light_1 objects, including a light fitted with the one-time
             ' key.
-            For Each LaserHazard As GTA.Object In World.GetAllObjects("light_1")
-                If Exists(LaserHazard) Then
-                    LaserHazard.Delete()
+            For Each obj As GTA.Object In World.GetAllObjects("light_1")
+                If Exists(obj) Then
+                    obj.Delete()
                 End If
             Next
         End If
@@ -308,11 +308,11 @@ Public Class FlashlightPlayer
             End If
             ' Enter gets the same delete-and-refit as Aim, again only when Cover is not held.
             If Game.isGameKeyPressed(GameKey.Enter) AndAlso Not Game.isGameKeyPressed(GameKey.Cover) AndAlso Not enterHeld Then
-                For Each obj2 As GTA.Object In World.GetAllObjects("light_1")
-                    If Exists(obj2) AndAlso obj2 IsNot Nothing Then
-                        obj2.Delete()
+                For Each obj As GTA.Object In World.GetAllObjects("light_1")
+                    If Exists(obj) AndAlso obj IsNot Nothing Then
+                        obj.Delete()
                     End If
-                Next obj2
+                Next obj
                 Flashlight2()
             End If
         End If
@@ -328,51 +328,51 @@ Public Class FlashlightPlayer
                 Next obj
             End If
             If Game.isGameKeyPressed(GameKey.Enter) AndAlso Not Game.isGameKeyPressed(GameKey.Cover) Then
-                For Each obj3 As GTA.Object In World.GetAllObjects("light_1")
-                    If Exists(obj3) AndAlso obj3 IsNot Nothing Then
-                        obj3.Delete()
+                For Each obj As GTA.Object In World.GetAllObjects("light_1")
+                    If Exists(obj) AndAlso obj IsNot Nothing Then
+                        obj.Delete()
                     End If
-                Next obj3
+                Next obj
             End If
         End If
         aimHeld = Game.isGameKeyPressed(GameKey.Aim) AndAlso Not Game.isGameKeyPressed(GameKey.Cover)
         enterHeld = Game.isGameKeyPressed(GameKey.Enter) AndAlso Not Game.isGameKeyPressed(GameKey.Cover)
 
-        'The Ped who has the laser is dead
+        'The Ped who has the light is dead
         If Player.Character.isDead Then
             ' On death every light is deleted, not just hidden. A light comes back only through a
             ' later refit or key press.
-            For Each objTwo As GTA.Object In World.GetAllObjects("light_1")
-                If Exists(objTwo) AndAlso objTwo IsNot Nothing Then
-                    objTwo.Delete()
+            For Each obj As GTA.Object In World.GetAllObjects("light_1")
+                If Exists(obj) AndAlso obj IsNot Nothing Then
+                    obj.Delete()
                 End If
-            Next objTwo
+            Next obj
         End If
 
         ' In a vehicle all lights are hidden. The next block shows them again on foot, and the
         ' phone check further down makes the final decision for this tick while the player is
         ' alive.
         If Player.Character.isInVehicle() Then
-            For Each objTwoB As GTA.Object In World.GetAllObjects("light_1")
-                If Exists(objTwoB) AndAlso objTwoB IsNot Nothing Then
-                    objTwoB.Visible = False
+            For Each obj As GTA.Object In World.GetAllObjects("light_1")
+                If Exists(obj) AndAlso obj IsNot Nothing Then
+                    obj.Visible = False
                 End If
-            Next objTwoB
+            Next obj
         End If
         If Not Player.Character.isInVehicle() Then
-            For Each objTwo2 As GTA.Object In World.GetAllObjects("light_1")
-                If Exists(objTwo2) AndAlso objTwo2 IsNot Nothing Then
-                    objTwo2.Visible = True
+            For Each obj As GTA.Object In World.GetAllObjects("light_1")
+                If Exists(obj) AndAlso obj IsNot Nothing Then
+                    obj.Visible = True
                 End If
-            Next objTwo2
+            Next obj
         End If
 
-        'Invisible Laser
+        'Invisible Light
         If Player.Character.isAlive Then
             ' A light is visible only when none of the five cellphone animations is playing and
             ' the player is on foot. Any other case falls through to the hide below.
-            For Each objThree As GTA.Object In World.GetAllObjects("light_1")
-                If Exists(objThree) AndAlso objThree IsNot Nothing Then
+            For Each obj As GTA.Object In World.GetAllObjects("light_1")
+                If Exists(obj) AndAlso obj IsNot Nothing Then
                     If Not _
                         [Function].Call(Of Boolean)("IS_CHAR_PLAYING_ANIM", Player.Character, "cellphone",
                                                   "cell_text_to_ear") Then
@@ -391,7 +391,7 @@ Public Class FlashlightPlayer
                                         ' Repeats the vehicle test, so the hide in a vehicle holds
                                         ' even though the earlier block already set visibility.
                                         If Not Player.Character.isInVehicle Then
-                                            objThree.Visible = True
+                                            obj.Visible = True
                                             ' Skips the hide at the end of the loop body for this
                                             ' object.
                                             Continue For
@@ -402,9 +402,9 @@ Public Class FlashlightPlayer
                         End If
                     End If
                     ' Reached when any phone animation is playing or the player is in a vehicle.
-                    objThree.Visible = False
+                    obj.Visible = False
                 End If
-            Next objThree
+            Next obj
         End If
 
         'Has no bullets
@@ -412,11 +412,11 @@ Public Class FlashlightPlayer
             ' An ammo count of zero or less deletes every light. Flashlight2 does not check ammo,
             ' so a light refitted earlier in this tick on an empty weapon is deleted here in the
             ' same tick.
-            For Each obj4 As GTA.Object In World.GetAllObjects("light_1")
-                If Exists(obj4) AndAlso obj4 IsNot Nothing Then
-                    obj4.Delete()
+            For Each obj As GTA.Object In World.GetAllObjects("light_1")
+                If Exists(obj) AndAlso obj IsNot Nothing Then
+                    obj.Delete()
                 End If
-            Next obj4
+            Next obj
         End If
     End Sub
 #End Region
@@ -427,11 +427,11 @@ Public Class FlashlightPlayer
     ''' presses leave one light, not a stack.
     ''' </summary>
     Private Sub Flashlight()
-        For Each obj0 As GTA.Object In World.GetAllObjects("light_1")
-            If Exists(obj0) AndAlso obj0 IsNot Nothing Then
-                obj0.Delete()
+        For Each obj As GTA.Object In World.GetAllObjects("light_1")
+            If Exists(obj) AndAlso obj IsNot Nothing Then
+                obj.Delete()
             End If
-        Next obj0
+        Next obj
 
         ' While the toggle is off, this light lasts only until Aim or Enter is next pressed,
         ' because the tick handler deletes lights then.

@@ -38,11 +38,11 @@ Public Class LasersightPlayer
             Next
             ' The weapon and ped are read once at the key press, so a switch during the wait below
             ' does not change which offsets are used.
-            Dim Just As Weapon = Player.Character.Weapons.Current
+            Dim CurrentWeapon As Weapon = Player.Character.Weapons.Current
             Dim PlayerPed As Ped = Player.Character
-            ' The weapon checks are separate Ifs rather than ElseIf, but Just holds one value, so
-            ' at most one of them matches.
-            If Just = Weapon.Handgun_Glock Then
+            ' The weapon checks are separate Ifs rather than ElseIf, but CurrentWeapon holds one value,
+            ' so at most one of them matches.
+            If CurrentWeapon = Weapon.Handgun_Glock Then
                 ' The object is created at the player's position and kept hidden until it is
                 ' attached and the wait has passed, so it is not shown standing loose where it
                 ' spawned.
@@ -67,7 +67,7 @@ Public Class LasersightPlayer
                     End If
                 End If
             End If
-            If Just = Weapon.Handgun_DesertEagle Then
+            If CurrentWeapon = Weapon.Handgun_DesertEagle Then
                 Dim Light As GTA.Object = World.CreateObject("light_2", PlayerPed.Position)
                 If Exists(Light) AndAlso Light IsNot Nothing Then
                     Light.Visible = False
@@ -84,7 +84,7 @@ Public Class LasersightPlayer
                     End If
                 End If
             End If
-            If Just = Weapon.SMG_MP5 Then
+            If CurrentWeapon = Weapon.SMG_MP5 Then
                 Dim Light As GTA.Object = World.CreateObject("light_2", PlayerPed.Position)
                 If Exists(Light) AndAlso Light IsNot Nothing Then
                     Light.Visible = False
@@ -101,7 +101,7 @@ Public Class LasersightPlayer
                     End If
                 End If
             End If
-            If Just = Weapon.SMG_Uzi Then
+            If CurrentWeapon = Weapon.SMG_Uzi Then
                 Dim Light As GTA.Object = World.CreateObject("light_2", PlayerPed.Position)
                 If Exists(Light) AndAlso Light IsNot Nothing Then
                     Light.Visible = False
@@ -118,7 +118,7 @@ Public Class LasersightPlayer
                     End If
                 End If
             End If
-            If Just = Weapon.Shotgun_Baretta Then
+            If CurrentWeapon = Weapon.Shotgun_Baretta Then
                 Dim Light As GTA.Object = World.CreateObject("light_2", PlayerPed.Position)
                 If Exists(Light) AndAlso Light IsNot Nothing Then
                     Light.Visible = False
@@ -135,7 +135,7 @@ Public Class LasersightPlayer
                     End If
                 End If
             End If
-            If Just = Weapon.Shotgun_Basic Then
+            If CurrentWeapon = Weapon.Shotgun_Basic Then
                 Dim Light As GTA.Object = World.CreateObject("light_2", PlayerPed.Position)
                 If Exists(Light) AndAlso Light IsNot Nothing Then
                     Light.Visible = False
@@ -152,7 +152,7 @@ Public Class LasersightPlayer
                     End If
                 End If
             End If
-            If Just = Weapon.Rifle_M4 Then
+            If CurrentWeapon = Weapon.Rifle_M4 Then
                 Dim Light As GTA.Object = World.CreateObject("light_2", PlayerPed.Position)
                 If Exists(Light) AndAlso Light IsNot Nothing Then
                     Light.Visible = False
@@ -169,7 +169,7 @@ Public Class LasersightPlayer
                     End If
                 End If
             End If
-            If Just = Weapon.Rifle_AK47 Then
+            If CurrentWeapon = Weapon.Rifle_AK47 Then
                 Dim Light As GTA.Object = World.CreateObject("light_2", PlayerPed.Position)
                 If Exists(Light) AndAlso Light IsNot Nothing Then
                     Light.Visible = False
@@ -186,7 +186,7 @@ Public Class LasersightPlayer
                     End If
                 End If
             End If
-            If Just = Weapon.SniperRifle_M40A1 Then
+            If CurrentWeapon = Weapon.SniperRifle_M40A1 Then
                 Dim Light As GTA.Object = World.CreateObject("light_2", PlayerPed.Position)
                 If Exists(Light) AndAlso Light IsNot Nothing Then
                     Light.Visible = False
@@ -203,7 +203,7 @@ Public Class LasersightPlayer
                     End If
                 End If
             End If
-            If Just = Weapon.SniperRifle_Basic Then
+            If CurrentWeapon = Weapon.SniperRifle_Basic Then
                 Dim Light As GTA.Object = World.CreateObject("light_2", PlayerPed.Position)
                 If Exists(Light) AndAlso Light IsNot Nothing Then
                     Light.Visible = False
@@ -220,7 +220,7 @@ Public Class LasersightPlayer
                     End If
                 End If
             End If
-            If Just = Weapon.Heavy_RocketLauncher Then
+            If CurrentWeapon = Weapon.Heavy_RocketLauncher Then
                 Dim Light As GTA.Object = World.CreateObject("light_2", PlayerPed.Position)
                 If Exists(Light) AndAlso Light IsNot Nothing Then
                     Light.Visible = False
@@ -368,14 +368,14 @@ Public Class LasersightPlayer
     ''' does not reach the other; both must be edited together to keep placement the same.
     ''' </summary>
     Private Sub Flashlight2()
-        ' Just and PlayerPed are read once, before the wait, so a weapon switch during the wait
+        ' CurrentWeapon and PlayerPed are read once, before the wait, so a weapon switch during the wait
         ' does not change which offsets are used.
-        Dim Just As Weapon = Player.Character.Weapons.Current
+        Dim CurrentWeapon As Weapon = Player.Character.Weapons.Current
         Dim PlayerPed As Ped = Player.Character
         ' Unlike Flashlight4Player, this checks the player ped before creating anything; with no
         ' ped, no light is made.
         If Exists(PlayerPed) AndAlso PlayerPed IsNot Nothing Then
-            If Just = Weapon.Handgun_Glock Then
+            If CurrentWeapon = Weapon.Handgun_Glock Then
                 Dim Light As GTA.Object = World.CreateObject("light_2", PlayerPed.Position)
                 If Exists(Light) AndAlso Light IsNot Nothing Then
                     Light.Visible = False
@@ -394,7 +394,7 @@ Public Class LasersightPlayer
                     End If
                 End If
             End If
-            If Just = Weapon.Handgun_DesertEagle Then
+            If CurrentWeapon = Weapon.Handgun_DesertEagle Then
                 Dim Light As GTA.Object = World.CreateObject("light_2", PlayerPed.Position)
                 If Exists(Light) AndAlso Light IsNot Nothing Then
                     Light.Visible = False
@@ -411,7 +411,7 @@ Public Class LasersightPlayer
                     End If
                 End If
             End If
-            If Just = Weapon.SMG_MP5 Then
+            If CurrentWeapon = Weapon.SMG_MP5 Then
                 Dim Light As GTA.Object = World.CreateObject("light_2", PlayerPed.Position)
                 If Exists(Light) AndAlso Light IsNot Nothing Then
                     Light.Visible = False
@@ -428,7 +428,7 @@ Public Class LasersightPlayer
                     End If
                 End If
             End If
-            If Just = Weapon.SMG_Uzi Then
+            If CurrentWeapon = Weapon.SMG_Uzi Then
                 Dim Light As GTA.Object = World.CreateObject("light_2", PlayerPed.Position)
                 If Exists(Light) AndAlso Light IsNot Nothing Then
                     Light.Visible = False
@@ -445,7 +445,7 @@ Public Class LasersightPlayer
                     End If
                 End If
             End If
-            If Just = Weapon.Shotgun_Baretta Then
+            If CurrentWeapon = Weapon.Shotgun_Baretta Then
                 Dim Light As GTA.Object = World.CreateObject("light_2", PlayerPed.Position)
                 If Exists(Light) AndAlso Light IsNot Nothing Then
                     Light.Visible = False
@@ -462,7 +462,7 @@ Public Class LasersightPlayer
                     End If
                 End If
             End If
-            If Just = Weapon.Shotgun_Basic Then
+            If CurrentWeapon = Weapon.Shotgun_Basic Then
                 Dim Light As GTA.Object = World.CreateObject("light_2", PlayerPed.Position)
                 If Exists(Light) AndAlso Light IsNot Nothing Then
                     Light.Visible = False
@@ -479,7 +479,7 @@ Public Class LasersightPlayer
                     End If
                 End If
             End If
-            If Just = Weapon.Rifle_M4 Then
+            If CurrentWeapon = Weapon.Rifle_M4 Then
                 Dim Light As GTA.Object = World.CreateObject("light_2", PlayerPed.Position)
                 If Exists(Light) AndAlso Light IsNot Nothing Then
                     Light.Visible = False
@@ -496,7 +496,7 @@ Public Class LasersightPlayer
                     End If
                 End If
             End If
-            If Just = Weapon.Rifle_AK47 Then
+            If CurrentWeapon = Weapon.Rifle_AK47 Then
                 Dim Light As GTA.Object = World.CreateObject("light_2", PlayerPed.Position)
                 If Exists(Light) AndAlso Light IsNot Nothing Then
                     Light.Visible = False
@@ -513,7 +513,7 @@ Public Class LasersightPlayer
                     End If
                 End If
             End If
-            If Just = Weapon.SniperRifle_M40A1 Then
+            If CurrentWeapon = Weapon.SniperRifle_M40A1 Then
                 Dim Light As GTA.Object = World.CreateObject("light_2", PlayerPed.Position)
                 If Exists(Light) AndAlso Light IsNot Nothing Then
                     Light.Visible = False
@@ -530,7 +530,7 @@ Public Class LasersightPlayer
                     End If
                 End If
             End If
-            If Just = Weapon.SniperRifle_Basic Then
+            If CurrentWeapon = Weapon.SniperRifle_Basic Then
                 Dim Light As GTA.Object = World.CreateObject("light_2", PlayerPed.Position)
                 If Exists(Light) AndAlso Light IsNot Nothing Then
                     Light.Visible = False
@@ -547,7 +547,7 @@ Public Class LasersightPlayer
                     End If
                 End If
             End If
-            If Just = Weapon.Heavy_RocketLauncher Then
+            If CurrentWeapon = Weapon.Heavy_RocketLauncher Then
                 Dim Light As GTA.Object = World.CreateObject("light_2", PlayerPed.Position)
                 If Exists(Light) AndAlso Light IsNot Nothing Then
                     Light.Visible = False
