@@ -25,17 +25,17 @@ Public Class FlashlightPlayer
     ''' for the one-time fit when no key is configured.
     ''' </summary>
     Public Sub New()
-        BindKey(Settings.GetValueKey("Flashlight", "SETTINGS", Keys.U), AddressOf Flashlight4Player)
-        BindKey(Settings.GetValueKey("Flashlight Once", "SETTINGS", Keys.O), AddressOf Flashlight)
+        BindKey(Settings.GetValueKey("Flashlight", "SETTINGS", Keys.U), AddressOf ToggleFlashlight)
+        BindKey(Settings.GetValueKey("Flashlight Once", "SETTINGS", Keys.O), AddressOf FlashlightOnce)
     End Sub
     ''' <summary>
     ''' Toggle handler. Turning on deletes every light_1 object and fits a light for the current weapon
     ''' at once. Turning off deletes every light_1 object.
     ''' </summary>
-    Private Sub Flashlight4Player()
+    Private Sub ToggleFlashlight()
         ' The flag flips before the weapon is checked. With a weapon that has no branch below, no
         ' light is created but the toggle is still on, so the next Aim or Enter press tries again
-        ' through Flashlight2.
+        ' through FitFlashlight.
         flash = Not flash
 
         If flash Then
@@ -291,7 +291,7 @@ Public Class FlashlightPlayer
     ''' vehicle and phone visibility, and the ammo check last. Any light created earlier in the same
     ''' tick is still subject to the later checks.
     ''' </summary>
-    Private Sub FlashlightOnProperly_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Tick
+    Private Sub FlashlightPlayer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Tick
         If flash Then
             'Player Controls
             If Game.isGameKeyPressed(GameKey.Aim) AndAlso Not Game.isGameKeyPressed(GameKey.Cover) AndAlso Not aimHeld Then
@@ -303,8 +303,8 @@ Public Class FlashlightPlayer
                         obj.Delete()
                     End If
                 Next obj
-                ' Flashlight2 waits 1000 ms before it shows the light.
-                Flashlight2()
+                ' FitFlashlight waits 1000 ms before it shows the light.
+                FitFlashlight()
             End If
             ' Enter gets the same delete-and-refit as Aim, again only when Cover is not held.
             If Game.isGameKeyPressed(GameKey.Enter) AndAlso Not Game.isGameKeyPressed(GameKey.Cover) AndAlso Not enterHeld Then
@@ -313,7 +313,7 @@ Public Class FlashlightPlayer
                         obj.Delete()
                     End If
                 Next obj
-                Flashlight2()
+                FitFlashlight()
             End If
         End If
         ' With the toggle off, Aim or Enter only deletes. This is what removes a light fitted with
@@ -409,7 +409,7 @@ Public Class FlashlightPlayer
 
         'Has no bullets
         If Player.Character.Weapons.Current.Ammo <= 0 Then
-            ' An ammo count of zero or less deletes every light. Flashlight2 does not check ammo,
+            ' An ammo count of zero or less deletes every light. FitFlashlight does not check ammo,
             ' so a light refitted earlier in this tick on an empty weapon is deleted here in the
             ' same tick.
             For Each obj As GTA.Object In World.GetAllObjects("light_1")
@@ -426,7 +426,7 @@ Public Class FlashlightPlayer
     ''' One-time fit that does not change the toggle. Existing lights are deleted first, so repeated
     ''' presses leave one light, not a stack.
     ''' </summary>
-    Private Sub Flashlight()
+    Private Sub FlashlightOnce()
         For Each obj As GTA.Object In World.GetAllObjects("light_1")
             If Exists(obj) AndAlso obj IsNot Nothing Then
                 obj.Delete()
@@ -435,15 +435,15 @@ Public Class FlashlightPlayer
 
         ' While the toggle is off, this light lasts only until Aim or Enter is next pressed,
         ' because the tick handler deletes lights then.
-        Flashlight2()
+        FitFlashlight()
     End Sub
 
     ''' <summary>
     ''' Fits one light for the current weapon, using the same per-weapon offsets and rotations as
-    ''' Flashlight4Player. It deletes nothing itself, so callers must clear old lights first.
+    ''' ToggleFlashlight. It deletes nothing itself, so callers must clear old lights first.
     ''' Unsupported weapons get no light.
     ''' </summary>
-    Private Sub Flashlight2()
+    Private Sub FitFlashlight()
         Dim Dude As GTA.Ped
         Dim CurrentWeapon As GTA.Weapon
         Dim light As GTA.Object

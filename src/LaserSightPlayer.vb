@@ -10,7 +10,7 @@ Public Class LasersightPlayer
     Inherits Script
 
     ''' <summary>
-    ''' True while the toggle key has the light on. Only Flashlight4Player flips it; death, empty
+    ''' True while the toggle key has the light on. Only ToggleLaserSight flips it; death, empty
     ''' ammo and the once key leave it unchanged.
     ''' </summary>
     Dim flash As Boolean = False
@@ -19,8 +19,8 @@ Public Class LasersightPlayer
     Dim enterHeld As Boolean = False
 
     Public Sub New()
-        BindKey(Settings.GetValueKey("LaserSight", "SETTINGS", Keys.Y), AddressOf Flashlight4Player)
-        BindKey(Settings.GetValueKey("LaserSight Once", "SETTINGS", Keys.I), AddressOf Flashlight)
+        BindKey(Settings.GetValueKey("LaserSight", "SETTINGS", Keys.Y), AddressOf ToggleLaserSight)
+        BindKey(Settings.GetValueKey("LaserSight Once", "SETTINGS", Keys.I), AddressOf LaserSightOnce)
     End Sub
 
     ''' <summary>
@@ -28,7 +28,7 @@ Public Class LasersightPlayer
     ''' weapons listed; any other weapon gets none, but flash still becomes True. Turning off deletes
     ''' every light_2 object.
     ''' </summary>
-    Private Sub Flashlight4Player()
+    Private Sub ToggleLaserSight()
         flash = Not flash
         If flash Then
             For Each Light As GTA.Object In World.GetAllObjects("light_2")
@@ -252,7 +252,7 @@ Public Class LasersightPlayer
     ''' clear on keys, delete on death, set visibility for vehicle or foot, delete on empty ammo,
     ''' then the final phone and vehicle pass.
     ''' </summary>
-    Private Sub FlashlightOnProperly_Tick(sender As Object, e As EventArgs) Handles Me.Tick
+    Private Sub LasersightPlayer_Tick(sender As Object, e As EventArgs) Handles Me.Tick
         If flash Then
             ' With the light on, pressing Aim or Enter while Cover is not held deletes
             ' every light once a press. It then rebuilds one for whatever weapon is current at that
@@ -263,7 +263,7 @@ Public Class LasersightPlayer
                         Light.Delete()
                     End If
                 Next
-                Flashlight2()
+                FitLaserSight()
             End If
             If Game.isGameKeyPressed(GameKey.Enter) AndAlso Not Game.isGameKeyPressed(GameKey.Cover) AndAlso Not enterHeld Then
                 For Each Light As GTA.Object In World.GetAllObjects("light_2")
@@ -271,7 +271,7 @@ Public Class LasersightPlayer
                         Light.Delete()
                     End If
                 Next
-                Flashlight2()
+                FitLaserSight()
             End If
         End If
         ' With the light off, the same keys only clear lights, such as one left by the once key.
@@ -352,27 +352,27 @@ Public Class LasersightPlayer
     ''' With flash False, that light stays until a tick clears it on death, on empty ammo, or on Aim
     ''' or Enter.
     ''' </summary>
-    Private Sub Flashlight()
+    Private Sub LaserSightOnce()
         ' Clearing first keeps repeated presses from stacking several lights on the hand.
         For Each Light As GTA.Object In World.GetAllObjects("light_2")
             If Exists(Light) AndAlso Light IsNot Nothing Then
                 Light.Delete()
             End If
         Next
-        Flashlight2()
+        FitLaserSight()
     End Sub
 
     ''' <summary>
     ''' Builds one light for the current weapon and is used by the once key and by the tick rebuild.
-    ''' Its offsets are a separate copy of the table in Flashlight4Player, so a change to one table
+    ''' Its offsets are a separate copy of the table in ToggleLaserSight, so a change to one table
     ''' does not reach the other; both must be edited together to keep placement the same.
     ''' </summary>
-    Private Sub Flashlight2()
+    Private Sub FitLaserSight()
         ' CurrentWeapon and PlayerPed are read once, before the wait, so a weapon switch during the wait
         ' does not change which offsets are used.
         Dim CurrentWeapon As Weapon = Player.Character.Weapons.Current
         Dim PlayerPed As Ped = Player.Character
-        ' Unlike Flashlight4Player, this checks the player ped before creating anything; with no
+        ' Unlike ToggleLaserSight, this checks the player ped before creating anything; with no
         ' ped, no light is made.
         If Exists(PlayerPed) AndAlso PlayerPed IsNot Nothing Then
             If CurrentWeapon = Weapon.Handgun_Glock Then
